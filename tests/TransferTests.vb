@@ -104,6 +104,7 @@ Public Class TransferTests
                 If CType(label, ToolStripItem).Text.StartsWith("Transfer [large.bin") AndAlso Not statuses.Any(Function(s) s.Contains("100%")) Then Click(form, "btnCancel")
             End Sub
         Transfer(Sub() ChooseFile(Sub() Click(form, "btnUploadFile"), upload))
+        Threading.Thread.Sleep(1000)
 
         Assert.True(New FileInfo(Path.Combine(server.Root, "large.bin")).Length < 20000000)
         Assert.DoesNotContain(statuses, Function(s) s.Contains("100%"))
