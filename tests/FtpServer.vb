@@ -45,6 +45,14 @@ Public Class FtpServer
         File.WriteAllText(Path.Combine(Root, "pub", "sub", "d.txt"), "d")
     End Sub
 
+    ''' <summary>Writes a file in Local of random bytes.</summary>
+    Public Function LocalFile(ByVal name As String, ByVal size As Integer) As String
+        Dim data(size - 1) As Byte
+        Call New Random().NextBytes(data)
+        LocalFile = Path.Combine(Local, name)
+        File.WriteAllBytes(LocalFile, data)
+    End Function
+
     Private Shared Function FreePort() As Integer
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()

@@ -34,16 +34,9 @@ Public Class ProgressFormTests
         Return texts
     End Function
 
-    Private Function LocalFile(ByVal size As Integer) As String
-        Dim data(size - 1) As Byte
-        Call New Random().NextBytes(data)
-        LocalFile = Path.Combine(local, "up.bin")
-        File.WriteAllBytes(LocalFile, data)
-    End Function
-
     <Fact>
     Public Sub Transfers_ShowTheirFiguresAndCloseTheDialogWhenDone()
-        Dim upload As String = LocalFile(3000000)
+        Dim upload As String = server.LocalFile("up.bin", 3000000)
         Dim shown As Dictionary(Of String, String) = Run(Dialog("upload", upload, "up.bin"))
         Assert.Equal(File.ReadAllBytes(upload), File.ReadAllBytes(Path.Combine(server.Root, "up.bin")))
         Assert.Equal("Transfering: up.bin", shown("groupBox1"))
@@ -62,7 +55,7 @@ Public Class ProgressFormTests
 
     <Fact>
     Public Sub Cancel_StopsTheTransferAndClosesTheDialog()
-        Dim upload As String = LocalFile(20000000)
+        Dim upload As String = server.LocalFile("up.bin", 20000000)
         Dim form As Form = Dialog("upload", upload, "up.bin")
         AddHandler Find(Of Label)(form, "lblTransfered").TextChanged, Sub() Click(form, "btnClose")
         Run(form)

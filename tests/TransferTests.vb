@@ -23,14 +23,6 @@ Public Class TransferTests
         form.Dispose()
     End Sub
 
-    ''' <summary>Writes a local file of random bytes.</summary>
-    Private Function LocalFile(ByVal name As String, ByVal size As Integer) As String
-        Dim data(size - 1) As Byte
-        Call New Random().NextBytes(data)
-        LocalFile = Path.Combine(local, name)
-        File.WriteAllBytes(LocalFile, data)
-    End Function
-
     ''' <summary>Runs the command and waits until its transfer has completed and the listing reloaded.</summary>
     Private Sub Transfer(ByVal command As Action)
         command()
@@ -43,7 +35,7 @@ Public Class TransferTests
 
     <Fact>
     Public Sub UploadFile_SendsTheChosenFile_AndRefusesAnExistingName()
-        Dim upload As String = LocalFile("up.bin", 300000)
+        Dim upload As String = server.LocalFile("up.bin", 300000)
         LogIn(form, server.Port, "chkPassive", "chkBinary")
         Transfer(Sub() ChooseFile(Sub() Click(form, "btnUploadFile"), upload))
 
@@ -58,7 +50,7 @@ Public Class TransferTests
 
     <Fact>
     Public Sub DownloadFile_SavesTheSelectedFileWhereChosen()
-        Dim original As String = LocalFile("original.bin", 200000)
+        Dim original As String = server.LocalFile("original.bin", 200000)
         File.Copy(original, Path.Combine(server.Root, "remote.bin"))
         LogIn(form, server.Port, "chkBinary")
         SelectNode(form, "treeFiles", "remote.bin")
@@ -72,8 +64,8 @@ Public Class TransferTests
     Public Sub UploadDirectory_SendsTheFolderWithItsSubfolders()
         Dim folder As String = Directory.CreateDirectory(Path.Combine(local, "photos", "2026")).Parent.FullName
         Directory.CreateDirectory(Path.Combine(folder, "empty"))
-        Dim first As String = LocalFile(Path.Combine("photos", "one.bin"), 1000)
-        Dim second As String = LocalFile(Path.Combine("photos", "2026", "two.bin"), 2000)
+        Dim first As String = server.LocalFile(Path.Combine("photos", "one.bin"), 1000)
+        Dim second As String = server.LocalFile(Path.Combine("photos", "2026", "two.bin"), 2000)
         LogIn(form, server.Port, "chkPassive", "chkBinary")
         Transfer(Sub() ChooseFolder(Sub() Click(form, "btnUploadDir"), folder))
 
@@ -97,7 +89,7 @@ Public Class TransferTests
 
     <Fact>
     Public Sub Cancel_StopsTheTransferAndGivesTheCommandsBack()
-        Dim upload As String = LocalFile("large.bin", 20000000)
+        Dim upload As String = server.LocalFile("large.bin", 20000000)
         LogIn(form, server.Port, "chkPassive", "chkBinary")
         AddHandler Find(Of StatusStrip)(form, "status").Items("Label").TextChanged,
             Sub(label, e)
