@@ -35,9 +35,7 @@ Public Class FtpServer
     ''' <summary>Empties Local, and puts Root back to a.txt, b.txt, pub/c.txt and pub/sub/d.txt.</summary>
     Public Sub Reset()
         Empty(Local)
-        For Each entry As String In Directory.GetFileSystemEntries(Root)
-            If Directory.Exists(entry) Then Directory.Delete(entry, True) Else File.Delete(entry)
-        Next
+        Empty(Root)
         Directory.CreateDirectory(Path.Combine(Root, "pub", "sub"))
         File.WriteAllText(Path.Combine(Root, "a.txt"), "hello" & vbLf)
         File.WriteAllText(Path.Combine(Root, "b.txt"), "bye" & vbLf)
