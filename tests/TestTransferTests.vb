@@ -28,6 +28,12 @@ Public Class TestTransferTests
 
     <Fact>
     Public Sub Go_InActiveMode_ListsTheRootAndEnablesTheCommands()
+        Find(Of TextBox)(form, "txtGMT").Text = "x"
+        LogIn(form, server.Port)
+        Assert.Equal("Input string was not in a correct format.", StatusText(form, "Label"))
+        Assert.Equal("Go", Find(Of Button)(form, "btnConnect").Text)
+        Assert.True(Find(Of TextBox)(form, "txtGMT").Enabled)
+
         Find(Of TextBox)(form, "txtGMT").Text = "2"
         LogIn(form, server.Port)
 

@@ -208,31 +208,38 @@ Public Class TestTransfer
         ' The button caption doubles as the connection state: "Go" means not connected.
         If btnConnect.Text = "Go" Then
 
-            'Try to establish a connection
-            setStatus("Logging in...")
-            setConnectGUI(False)
+            Try
+                'Try to establish a connection
+                setStatus("Logging in...")
+                setConnectGUI(False)
 
-            'Login to the ftp server
-            _ftp.HostAddress = txtHost.Text
-            _ftp.UserName = txtLogin.Text
-            _ftp.Password = txtPass.Text
-            ' Port and GMT must hold whole numbers; Integer.Parse throws on anything else.
-            _ftp.Port = Integer.Parse(txtPort.Text)
-            _ftp.UseBinary = chkBinary.Checked
-            _ftp.OverwriteFiles = chkOverWrite.Checked
-            _ftp.OverwriteReadOnlyFiles = chkReadOnly.Checked
-            _ftp.EnableSSL = chkSSL.Checked
-            _ftp.UsePassive = chkPassive.Checked
-            _ftp.GMT = Integer.Parse(txtGMT.Text)
+                'Login to the ftp server
+                _ftp.HostAddress = txtHost.Text
+                _ftp.UserName = txtLogin.Text
+                _ftp.Password = txtPass.Text
+                ' Port and GMT must hold whole numbers; Integer.Parse throws on anything else.
+                _ftp.Port = Integer.Parse(txtPort.Text)
+                _ftp.UseBinary = chkBinary.Checked
+                _ftp.OverwriteFiles = chkOverWrite.Checked
+                _ftp.OverwriteReadOnlyFiles = chkReadOnly.Checked
+                _ftp.EnableSSL = chkSSL.Checked
+                _ftp.UsePassive = chkPassive.Checked
+                _ftp.GMT = Integer.Parse(txtGMT.Text)
 
-            'Default to the root directory
-            _ftp.CurrentDirectory = "/"
+                'Default to the root directory
+                _ftp.CurrentDirectory = "/"
 
-            loadDirectory(String.Empty)
-            ' The next click takes the Dispose branch.
-            btnConnect.Text = "Dispose"
+                loadDirectory(String.Empty)
+                ' The next click takes the Dispose branch.
+                btnConnect.Text = "Dispose"
 
-            setCommandGUI(True)
+                setCommandGUI(True)
+            Catch ex As Exception
+                ' A port or GMT that is no whole number, or a refused login, leaves the settings open
+                ' to mend and Go to try again.
+                setStatus(ex.Message)
+                setConnectGUI(True)
+            End Try
         Else
             'Dispose the connection
             _ftp.Dispose()
