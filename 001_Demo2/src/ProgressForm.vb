@@ -71,10 +71,10 @@ Public Class ProgressForm
 
       ' Format "n2" gives two decimals with group separators, e.g. 1234.5 becomes 1,234.50 in an
       ' English culture.
-      lblAvg.Text = _ftp.KiloByteAverage.ToString("n" & 2)
-      lblCurrent.Text = _ftp.KiloBytePerSecond.ToString("n" & 2)
+      lblAvg.Text = _ftp.KiloByteAverage.ToString("n2")
+      lblCurrent.Text = _ftp.KiloBytePerSecond.ToString("n2")
       lblElapsed.Text = _ftp.TimeElapsed.ToString()
-      lblPeak.Text = _ftp.KiloBytePeak.ToString("n" & 2)
+      lblPeak.Text = _ftp.KiloBytePeak.ToString("n2")
       lblTransfered.Text = e.BytesTransfered.ToString()
 
     End If
