@@ -48,7 +48,7 @@ Public Class ProgressForm
 
     If Me.InvokeRequired Then
       Dim d As New ProgressEvent(AddressOf ftp_ProgressEvent)
-      Me.Invoke(d, New Object() {CType(sender, FTP), e})
+      Me.Invoke(d, New Object() {sender, e})
     Else
 
       curFile = _ftp.CurrentFileBeingTransferred
