@@ -87,7 +87,6 @@ Public Class ProgressForm
       Try
         If isDownloading Then
           Thread.Sleep(500)
-        Else
         End If
 
       Catch ex As Exception
