@@ -80,7 +80,7 @@ Public Class ProgressForm
     End If
   End Sub
 
-  Private Sub Form2_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+  Private Sub ProgressForm_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
     If cancelled Then
       _ftp.Cancel()

@@ -56,7 +56,7 @@ Public Class TestTransfer
     ''' <summary>
     ''' On loading of the form create the ftp object
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub TestTransfer_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
         ' One FTP object serves the form's whole lifetime, so the handlers are attached only once.
         _ftp = New FTP
